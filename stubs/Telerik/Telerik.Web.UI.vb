@@ -196,7 +196,7 @@ Namespace Telerik.Web.UI
 
         Protected Overrides Function CreateChildControls(dataSource As IEnumerable, dataBinding As Boolean) As Integer
             Dim count As Integer = MyBase.CreateChildControls(dataSource, dataBinding)
-            If dataBinding AndAlso AllowFilteringByColumn AndAlso HeaderRow IsNot Nothing Then
+            If dataBinding AndAlso AllowFilteringByColumn AndAlso HeaderRow IsNot Nothing AndAlso DataColumns.Count > 0 Then
                 Dim filterRow As New GridFilteringItem
                 For Each column As DataColumn In DataColumns
                     Dim cell As New TableCell
