@@ -78,7 +78,7 @@ Public Class DataReportTests
         Assert.Equal("12 11 10 09 08 07 06 05 04 03", Users(Text(PostBack(sorted, "1", "RadGrid1", "Sort$Attempts"))))
         Dim filtered As String = Text(PostBack(Text(PostBack(page, "1", "RadGrid1", "Page$2")), "1", "", filter:="UserName", value:="r1"))
         Assert.Equal("10 11 12", Users(filtered))
-        Assert.Equal("07", Users(Text(PostBack(page, "1", "", filter:="Attempts", value:="7"))))
+        Assert.Equal("01", Users(Text(PostBack(page, "1", "", filter:="Attempts", value:="1"))))
     End Sub
 
     <Fact>
