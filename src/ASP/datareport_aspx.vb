@@ -43,7 +43,7 @@ Namespace ASP
         End Property
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control2() As HtmlLink
+        Private Function __BuildControlStylesheetLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "~/App_Themes/stylesheet-8000.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
@@ -52,7 +52,7 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control3() As HtmlLink
+        Private Function __BuildControlMenuLink() As HtmlLink
             Dim link As New HtmlLink()
             link.Href = "~/App_Themes/Menu.Metro.css"
             CType(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
@@ -61,7 +61,7 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control4() As HtmlTitle
+        Private Function __BuildControlTitle() As HtmlTitle
             Dim title As New HtmlTitle()
             Return title
         End Function
@@ -75,13 +75,13 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control5() As Telerik.Web.UI.RadCodeBlock
+        Private Function __BuildControlCodeBlock() As Telerik.Web.UI.RadCodeBlock
             Dim codeBlock As New Telerik.Web.UI.RadCodeBlock()
-            codeBlock.SetRenderMethodDelegate(New RenderMethod(AddressOf __Render__control5))
+            codeBlock.SetRenderMethodDelegate(New RenderMethod(AddressOf __RenderCodeBlock))
             Return codeBlock
         End Function
 
-        Private Sub __Render__control5(writer As HtmlTextWriter, parameterContainer As Control)
+        Private Sub __RenderCodeBlock(writer As HtmlTextWriter, parameterContainer As Control)
             Me.WriteUTF8ResourceString(writer, 0, 349, True)
             writer.Write(Telerik.Web.SkinRegistrar.GetWebResourceUrl(Me.Page, GetType(Telerik.Web.UI.RadGrid), "Telerik.Web.UI.Skins.Metro.Common.radActionsSprite.png"))
             Me.WriteUTF8ResourceString(writer, 349, 440, True)
@@ -92,23 +92,23 @@ Namespace ASP
             Dim head As New HtmlHead("head")
             Head1 = head
             head.ID = "Head1"
-            Dim stylesheetLink As HtmlLink = __BuildControl__control2()
+            Dim stylesheetLink As HtmlLink = __BuildControlStylesheetLink()
             Dim menuLink As HtmlLink
             Dim title As HtmlTitle
             Dim headLiteral As Literal
             Dim codeBlock As Telerik.Web.UI.RadCodeBlock
             Dim parser As IParserAccessor = head
             parser.AddParsedSubObject(stylesheetLink)
-            menuLink = __BuildControl__control3()
+            menuLink = __BuildControlMenuLink()
             parser.AddParsedSubObject(menuLink)
             ' Script tags use root-relative paths, so they resolve only when the site runs at the
             ' web root.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/jquery-1.9.1.min.js""></script>" & vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/cs_library-8136.min.js""></script>" & vbCrLf))
-            title = __BuildControl__control4()
+            title = __BuildControlTitle()
             parser.AddParsedSubObject(title)
             headLiteral = __BuildControllitHead()
             parser.AddParsedSubObject(headLiteral)
-            codeBlock = __BuildControl__control5()
+            codeBlock = __BuildControlCodeBlock()
             parser.AddParsedSubObject(codeBlock)
             ' Reads 535 chars from offset 789, directly after the code block's 0 + 349 + 440
             ' chars.
@@ -128,62 +128,62 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control6(clientEvents As Telerik.Web.UI.AjaxClientEvents)
+        Private Sub __BuildControlClientEvents(clientEvents As Telerik.Web.UI.AjaxClientEvents)
             ' Names a client function that must exist in the page script, because it is called at
             ' the start of every AJAX request.
             clientEvents.OnRequestStart = "onRequestStart"
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control10() As Telerik.Web.UI.AjaxUpdatedControl
+        Private Function __BuildControlExportUpdatedControl() As Telerik.Web.UI.AjaxUpdatedControl
             Dim updatedControl As New Telerik.Web.UI.AjaxUpdatedControl()
             updatedControl.ControlID = "RadGrid1"
             Return updatedControl
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control9(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
-            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControl__control10()
+        Private Sub __BuildControlExportUpdatedControls(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
+            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControlExportUpdatedControl()
             updatedControls.Add(updatedControl)
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control8() As Telerik.Web.UI.AjaxSetting
+        Private Function __BuildControlExportAjaxSetting() As Telerik.Web.UI.AjaxSetting
             Dim setting As New Telerik.Web.UI.AjaxSetting()
             ' ExportButton postbacks go through AJAX with RadGrid1 as the updated control. These
             ' ID strings must match the IDs set in the builders below.
             setting.AjaxControlID = "ExportButton"
-            __BuildControl__control9(setting.UpdatedControls)
+            __BuildControlExportUpdatedControls(setting.UpdatedControls)
             Return setting
         End Function
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control13() As Telerik.Web.UI.AjaxUpdatedControl
+        Private Function __BuildControlExport2UpdatedControl() As Telerik.Web.UI.AjaxUpdatedControl
             Dim updatedControl As New Telerik.Web.UI.AjaxUpdatedControl()
             updatedControl.ControlID = "RadGrid1"
             Return updatedControl
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control12(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
-            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControl__control13()
+        Private Sub __BuildControlExport2UpdatedControls(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
+            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControlExport2UpdatedControl()
             updatedControls.Add(updatedControl)
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Function __BuildControl__control11() As Telerik.Web.UI.AjaxSetting
+        Private Function __BuildControlExport2AjaxSetting() As Telerik.Web.UI.AjaxSetting
             Dim setting As New Telerik.Web.UI.AjaxSetting()
             ' Same arrangement for the second export link, again updating RadGrid1.
             setting.AjaxControlID = "ExportButton2"
-            __BuildControl__control12(setting.UpdatedControls)
+            __BuildControlExport2UpdatedControls(setting.UpdatedControls)
             Return setting
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control7(ajaxSettings As Telerik.Web.UI.AjaxSettingsCollection)
-            Dim exportSetting As Telerik.Web.UI.AjaxSetting = __BuildControl__control8()
+        Private Sub __BuildControlAjaxSettings(ajaxSettings As Telerik.Web.UI.AjaxSettingsCollection)
+            Dim exportSetting As Telerik.Web.UI.AjaxSetting = __BuildControlExportAjaxSetting()
             ajaxSettings.Add(exportSetting)
-            Dim export2Setting As Telerik.Web.UI.AjaxSetting = __BuildControl__control11()
+            Dim export2Setting As Telerik.Web.UI.AjaxSetting = __BuildControlExport2AjaxSetting()
             ajaxSettings.Add(export2Setting)
         End Sub
 
@@ -196,8 +196,8 @@ Namespace ASP
             ajaxManager.ApplyStyleSheetSkin(Me)
             ajaxManager.ID = "RadAjaxManager1"
             CType(ajaxManager, IAttributeAccessor).SetAttribute("AsyncPostBackTimeout", "3600")
-            __BuildControl__control6(ajaxManager.ClientEvents)
-            __BuildControl__control7(ajaxManager.AjaxSettings)
+            __BuildControlClientEvents(ajaxManager.ClientEvents)
+            __BuildControlAjaxSettings(ajaxManager.AjaxSettings)
             Return ajaxManager
         End Function
 
@@ -231,13 +231,13 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control15(selecting As Telerik.Web.UI.GridSelecting)
+        Private Sub __BuildControlSelecting(selecting As Telerik.Web.UI.GridSelecting)
             ' Rows cannot be selected, so clicks do not change grid state.
             selecting.AllowRowSelect = False
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control16(resizing As Telerik.Web.UI.GridResizing)
+        Private Sub __BuildControlResizing(resizing As Telerik.Web.UI.GridResizing)
             ' Columns can be resized or fit to content, but rows cannot. Resizing a column leaves
             ' the grid width unchanged and does not clip cell text.
             resizing.AllowResizeToFit = True
@@ -250,29 +250,29 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control14(clientSettings As Telerik.Web.UI.GridClientSettings)
+        Private Sub __BuildControlClientSettings(clientSettings As Telerik.Web.UI.GridClientSettings)
             clientSettings.AllowColumnsReorder = True
             ' Column reordering goes back to the server instead of happening only in the browser.
             ' Reorder moves the column rather than swapping it with the target.
             clientSettings.ReorderColumnsOnClient = False
             clientSettings.ColumnsReorderMethod = Telerik.Web.UI.GridClientSettings.GridColumnsReorderMethod.Reorder
             clientSettings.EnableRowHoverStyle = True
-            __BuildControl__control15(clientSettings.Selecting)
-            __BuildControl__control16(clientSettings.Resizing)
+            __BuildControlSelecting(clientSettings.Selecting)
+            __BuildControlResizing(clientSettings.Resizing)
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control18(animation As Telerik.Web.UI.AnimationSettings)
+        Private Sub __BuildControlCollapseAnimation(animation As Telerik.Web.UI.AnimationSettings)
             animation.Type = Telerik.Web.UI.AnimationType.OutQuint
             ' Filter menu collapse lasts 200 milliseconds.
             animation.Duration = 200
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControl__control17(filterMenu As Telerik.Web.UI.GridFilterMenu)
+        Private Sub __BuildControlFilterMenu(filterMenu As Telerik.Web.UI.GridFilterMenu)
             filterMenu.Skin = "Metro"
             filterMenu.EnableTheming = True
-            __BuildControl__control18(filterMenu.CollapseAnimation)
+            __BuildControlCollapseAnimation(filterMenu.CollapseAnimation)
         End Sub
 
         <DebuggerNonUserCode()>
@@ -295,8 +295,8 @@ Namespace ASP
             ' With LINQ expressions off, filter expressions are built as string conditions rather
             ' than LINQ.
             grid.EnableLinqExpressions = False
-            __BuildControl__control14(grid.ClientSettings)
-            __BuildControl__control17(grid.FilterMenu)
+            __BuildControlClientSettings(grid.ClientSettings)
+            __BuildControlFilterMenu(grid.FilterMenu)
             AddHandler grid.ColumnCreated, AddressOf RadGrid1_ColumnCreated
             Return grid
         End Function
