@@ -62,8 +62,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlTitle() As HtmlTitle
-            Dim title As New HtmlTitle()
-            Return title
+            Return New HtmlTitle()
         End Function
 
         <DebuggerNonUserCode()>
@@ -143,8 +142,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub __BuildControlExportUpdatedControls(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
-            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControlExportUpdatedControl()
-            updatedControls.Add(updatedControl)
+            updatedControls.Add(__BuildControlExportUpdatedControl())
         End Sub
 
         <DebuggerNonUserCode()>
@@ -166,8 +164,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub __BuildControlExport2UpdatedControls(updatedControls As Telerik.Web.UI.AjaxUpdatedControlsCollection)
-            Dim updatedControl As Telerik.Web.UI.AjaxUpdatedControl = __BuildControlExport2UpdatedControl()
-            updatedControls.Add(updatedControl)
+            updatedControls.Add(__BuildControlExport2UpdatedControl())
         End Sub
 
         <DebuggerNonUserCode()>
@@ -181,10 +178,8 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub __BuildControlAjaxSettings(ajaxSettings As Telerik.Web.UI.AjaxSettingsCollection)
-            Dim exportSetting As Telerik.Web.UI.AjaxSetting = __BuildControlExportAjaxSetting()
-            ajaxSettings.Add(exportSetting)
-            Dim export2Setting As Telerik.Web.UI.AjaxSetting = __BuildControlExport2AjaxSetting()
-            ajaxSettings.Add(export2Setting)
+            ajaxSettings.Add(__BuildControlExportAjaxSetting())
+            ajaxSettings.Add(__BuildControlExport2AjaxSetting())
         End Sub
 
         <DebuggerNonUserCode()>
@@ -358,10 +353,8 @@ Namespace ASP
             Dim parser As IParserAccessor
             ' Width and height are both 100 percent, so the panel fills the outer container. The
             ' inner div scrolls through overflow: auto.
-            Dim size As Unit = New Unit(100.0, UnitType.Percentage)
-            panel.Width = size
-            size = New Unit(100.0, UnitType.Percentage)
-            panel.Height = size
+            panel.Width = New Unit(100.0, UnitType.Percentage)
+            panel.Height = New Unit(100.0, UnitType.Percentage)
             panel.CssClass = "mainPanel"
             parser = panel
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                <div id=""innerPageContainer"" class=""innerPageContainer"" style=""overflow: auto; height: 100%;"">" & vbCrLf & "                    <div id=""paddingContainer"" class=""paddingContainer"">" & vbCrLf & "                        <div class=""title"">"))
