@@ -62,9 +62,8 @@ Partial Class admin_passwordresetportal_reporting_datareport
 
     Protected Sub RadGrid1_ColumnCreated(sender As Object, e As Telerik.Web.UI.GridColumnCreatedEventArgs) Handles RadGrid1.ColumnCreated
         If e.Column.DataType.Name = "String" Then
-            Dim f As New GridFilteringItem
-            Dim x As String
-            x = f.GetType.ToString
+            Dim filterItem As New GridFilteringItem
+            Dim typeName As String = filterItem.GetType.ToString
         End If
     End Sub
 
